@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports Lumenera.USB
-Imports Project1
-
 ''' <summary>One test a job, each through a real Form1 shown on screen with the stand-in cameras behind it.</summary>
 Public Class FormTests
     Public Shared Sub StartShowsBlankValuesAndDisabledTest()

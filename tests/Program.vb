@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Runs each public test of FormTests on this thread, in a scratch working folder, and ends with
 ''' the line "N passed, N failed"; the exit code is 1 when a test failed.

@@ -50,12 +50,16 @@ Friend Class Form1
 
 #Region "Form Controls"
     ''' <summary>
-    ''' CInt throws on non-numeric text in the camera box.
+    ''' Non-numeric text in the camera box selects no camera, so opening it fails.
     ''' </summary>
     Private Sub CommandConnect_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandConnect.Click
         If m_bConnected = False Then
             '// Get the camera number
-            m_lCamera = CInt(TextCamera.Text)
+            Try
+                m_lCamera = CInt(TextCamera.Text)
+            Catch
+                m_lCamera = -1
+            End Try
 
             '// Open a connection to the selected camera
             m_hCamera = api.CameraOpen(m_lCamera)
@@ -123,7 +127,11 @@ Friend Class Form1
         Me.Cursor = Cursors.WaitCursor
 
         '// See how many images the user wants to capture
-        sNumImages = CInt(TextFrames.Text)
+        Try
+            sNumImages = CInt(TextFrames.Text)
+        Catch
+            sNumImages = 0
+        End Try
         If (sNumImages <= 0) Then '// Check if frame wanted is valid
             Me.Cursor = curCursor
             MsgBox("Frame number provided is invalid. It should be > 0.")
@@ -139,6 +147,7 @@ Friend Class Form1
         Catch
             Me.Cursor = curCursor
             MsgBox("Failed to query camera properties. Test not started.")
+            Exit Sub
         End Try
 
         Try
@@ -167,6 +176,7 @@ Friend Class Form1
         Try
             flags = api.GetProperty(m_hCamera, LucamProperty.ColorFormat)
         Catch
+            Me.Cursor = curCursor
             MsgBox("Failed to get camera colour format")
             Exit Sub
         End Try
@@ -213,11 +223,10 @@ Friend Class Form1
 
         '// Create the frame format
         binningFactor = 1
-        ' CInt rounds to the nearest integer rather than truncating, so the width becomes the
-        ' multiple of 8 times the binning factor closest to the maximum. For example, 1282 / 8 =
-        ' 160.25 rounds to 160, giving 1280.
-        camFrameFormat.Format.Width = (CInt((captureInfo.Width / (binningFactor * 8))) * (binningFactor * 8))
-        camFrameFormat.Format.Height = (CInt((captureInfo.Height / (binningFactor * 8))) * (binningFactor * 8))
+        ' Integer division truncates, so the width becomes the largest multiple of 8 times the
+        ' binning factor that fits the maximum. For example, 1286 \ 8 = 160, giving 1280.
+        camFrameFormat.Format.Width = ((captureInfo.Width \ (binningFactor * 8)) * (binningFactor * 8))
+        camFrameFormat.Format.Height = ((captureInfo.Height \ (binningFactor * 8)) * (binningFactor * 8))
         camFrameFormat.Format.BinningX = CShort(binningFactor)
         camFrameFormat.Format.BinningY = CShort(binningFactor)
         camFrameFormat.Format.FlagsX = 0 ' use FrameFormatFlags.BinSum for BinSum or FrameFormatFlags.BinAvg for BinAvg, pixel binning
@@ -284,6 +293,7 @@ Friend Class Form1
                 Me.Cursor = curCursor
                 MsgBox("Failed to take fast frame. Stopping test.")
                 m_bRunning = False
+                sNumImages = sImageNum - 1 '// frames taken and saved
                 Exit While
             Else
                 '// grab a frame and save the raw data buffer
@@ -292,6 +302,7 @@ Friend Class Form1
                     Dim lastError As LucamError = dll.LucamGetLastErrorForCamera(m_hCamera)
                     MsgBox("Failed to save raw image #" + sImageNum.ToString())
                     m_bRunning = False
+                    sNumImages = sImageNum - 1 '// frames taken and saved
                     Exit While
                 End If
 

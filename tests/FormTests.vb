@@ -15,6 +15,9 @@ Public Class FormTests
             Check(ClickForMessage(form.CommandConnect) = "Failed to open camera. Make sure you have provided a valid camera number.", "failure message")
             Check(form.CommandConnect.Text = "Connect" AndAlso form.TextCamera.Enabled AndAlso Not form.CommandStart.Enabled, "still disconnected")
 
+            form.TextCamera.Text = "x"
+            Check(ClickForMessage(form.CommandConnect) = "Failed to open camera. Make sure you have provided a valid camera number.", "non-numeric camera message")
+
             form.TextCamera.Text = "1"
             Check(ClickForMessage(form.CommandConnect) Is Nothing, "no message")
             Check(form.CommandConnect.Text = "Disconnect" AndAlso form.CommandStart.Enabled AndAlso form.TextFrames.Enabled AndAlso Not form.TextCamera.Enabled, "connected controls")
@@ -56,10 +59,25 @@ Public Class FormTests
                 Check(pixel.R <> pixel.B, "colour bitmap")
             End Using
 
-            form.TextFrames.Text = "0"
             Directory.Delete("imageGrabbing", True)
-            Check(ClickForMessage(form.CommandStart) = "Frame number provided is invalid. It should be > 0.", "invalid frames message")
-            Check(Not Directory.Exists("imageGrabbing"), "nothing captured")
+            Directory.CreateDirectory("imageGrabbing/rawImage2.raw") '// frame 2 can't be saved
+            form.TextFrames.Text = "3"
+            Check(ClickForMessage(form.CommandStart) = "Failed to save raw image #2", "failed save message")
+            Check(File.Exists("imageGrabbing/image1.bmp") AndAlso Not File.Exists("imageGrabbing/rawImage3.raw") AndAlso Not File.Exists("imageGrabbing/image3.bmp"), "saved frame converted, test stopped")
+
+            Directory.Delete("imageGrabbing", True)
+            For Each frames As String In {"0", "x"}
+                form.TextFrames.Text = frames
+                Check(ClickForMessage(form.CommandStart) = "Frame number provided is invalid. It should be > 0.", "invalid frames message")
+            Next
+            Check(Not Directory.Exists("imageGrabbing") AndAlso form.Cursor Is Cursors.Default, "nothing captured, cursor restored")
+
+            api.CameraClose(Handle(form)) '// the camera is gone
+            form.TextFrames.Text = "3"
+            Dim message As String = ClickForMessage(form.CommandStart)
+            Check(ClickForMessage(form.CommandConnect) = "Failed to close connection to camera.", "close failure message")
+            Check(message = "Failed to query camera properties. Test not started.", "one failure message")
+            Check(Not Directory.Exists("imageGrabbing") AndAlso form.Cursor Is Cursors.Default, "test not started")
         End Using
     End Sub
 
@@ -102,8 +120,8 @@ Public Class FormTests
     End Sub
 
     ''' <summary>
-    ''' Clicks the button and returns the text of the message box that the click shows, closing
-    ''' it, or Nothing when none shows. Mono's message box keeps its text in msgbox_text.
+    ''' Clicks the button and returns the text of the message boxes that the click shows, closing
+    ''' each, or Nothing when none shows. Mono's message box keeps its text in msgbox_text.
     ''' </summary>
     Private Shared Function ClickForMessage(ByVal button As Button) As String
         Dim message As String = Nothing
@@ -112,7 +130,7 @@ Public Class FormTests
                 Sub()
                     For Each box As Form In Application.OpenForms
                         If Not TypeOf box Is Form1 Then
-                            message = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                            message &= CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
                             box.Close()
                             Exit For
                         End If

@@ -105,10 +105,10 @@ Friend Class Form1
     Private Sub CommandStart_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandStart.Click
         Dim sDirPath As String = ".\imageGrabbing\"
         Dim sImageTitle As String = "rawImage"
-        Dim sImageNum As Integer
+        Dim lImageNum As Integer
         Dim sFile As String
         Dim bBuf() As Byte '// data buffer
-        Dim sNumImages As Integer
+        Dim lNumImages As Integer
         Dim bConvertedBuf() As Byte '// handle to 24 bit data that will be displayed
         Dim lSize As Integer '// size of the data buffer
         Dim lTimeBeforeImage As Integer, lTimeAfterImage As Integer, lTimeStart As Integer, lTimeEnd As Integer, lTimePrev As Integer
@@ -128,11 +128,11 @@ Friend Class Form1
 
         '// See how many images the user wants to capture
         Try
-            sNumImages = CInt(TextFrames.Text)
+            lNumImages = CInt(TextFrames.Text)
         Catch
-            sNumImages = 0
+            lNumImages = 0
         End Try
-        If (sNumImages <= 0) Then '// Check if frame wanted is valid
+        If (lNumImages <= 0) Then '// Check if frame wanted is valid
             Me.Cursor = curCursor
             MsgBox("Frame number provided is invalid. It should be > 0.")
             Exit Sub
@@ -250,7 +250,7 @@ Friend Class Form1
             lSize = lSize * 2
         End If
         ' ReDim takes an upper bound, so the buffer holds lSize + 1 bytes.
-        ReDim Globals_Renamed.g_RawFrame(lSize)
+        ReDim Globals.g_RawFrame(lSize)
 
         '// Update display
         LabelCaptureTimeValue.Text = "---"
@@ -258,7 +258,7 @@ Friend Class Form1
         LabelAvgCaptureValue.Text = "---"
 
         '// Capture frames
-        sImageNum = 0
+        lImageNum = 0
         ' Set before the capture loop starts. It is cleared when a capture or save fails and again
         ' once conversion finishes.
         m_bRunning = True
@@ -268,7 +268,7 @@ Friend Class Form1
         lTimePrev = 0 ' clean up
         ' GetTickCount counts milliseconds. The measured span also covers creating the folder,
         ' saving every raw file and leaving fast frames mode, not just the captures.
-        lTimeStart = Globals_Renamed.GetTickCount() '// Time when fast frames starts 
+        lTimeStart = Globals.GetTickCount() '// Time when fast frames starts 
         lTimeBeforeImage = lTimeStart ' time before image
 
         '// Creating folder for image capture
@@ -281,28 +281,28 @@ Friend Class Form1
         End If
         dirInfo = My.Computer.FileSystem.GetDirectoryInfo(sDirPath)
 
-        sImageNum = 0
-        While sImageNum < sNumImages
-            sImageNum = sImageNum + 1
+        lImageNum = 0
+        While lImageNum < lNumImages
+            lImageNum = lImageNum + 1
             '// Setup file name
-            sFile = sDirPath + sImageTitle + sImageNum.ToString() + ".raw"
+            sFile = sDirPath + sImageTitle + lImageNum.ToString() + ".raw"
 
             ' Every frame lands in the same shared buffer, so it has to be written to disk before
             ' the next capture overwrites it.
-            If Not dll.LucamTakeFastFrame(m_hCamera, Globals_Renamed.g_RawFrame) Then
+            If Not dll.LucamTakeFastFrame(m_hCamera, Globals.g_RawFrame) Then
                 Me.Cursor = curCursor
                 MsgBox("Failed to take fast frame. Stopping test.")
                 m_bRunning = False
-                sNumImages = sImageNum - 1 '// frames taken and saved
+                lNumImages = lImageNum - 1 '// frames taken and saved
                 Exit While
             Else
                 '// grab a frame and save the raw data buffer
-                If Not dll.LucamSaveImageEx(m_hCamera, CInt(camFrameFormat.Format.Width / camFrameFormat.Format.SubSampleX), CInt(camFrameFormat.Format.Height / camFrameFormat.Format.SubSampleY), camFrameFormat.Format.PixelFormat, Globals_Renamed.g_RawFrame, sFile) Then
+                If Not dll.LucamSaveImageEx(m_hCamera, CInt(camFrameFormat.Format.Width / camFrameFormat.Format.SubSampleX), CInt(camFrameFormat.Format.Height / camFrameFormat.Format.SubSampleY), camFrameFormat.Format.PixelFormat, Globals.g_RawFrame, sFile) Then
                     Me.Cursor = curCursor
                     Dim lastError As LucamError = dll.LucamGetLastErrorForCamera(m_hCamera)
-                    MsgBox("Failed to save raw image #" + sImageNum.ToString())
+                    MsgBox("Failed to save raw image #" + lImageNum.ToString())
                     m_bRunning = False
-                    sNumImages = sImageNum - 1 '// frames taken and saved
+                    lNumImages = lImageNum - 1 '// frames taken and saved
                     Exit While
                 End If
 
@@ -318,16 +318,16 @@ Friend Class Form1
             MsgBox("Failed to properly exit out of fast frames mode.")
         End Try
 
-        lTimeEnd = Globals_Renamed.GetTickCount()
+        lTimeEnd = Globals.GetTickCount()
 
         '// Evaluating image capture speeds and displaying results
-        sImageNum = sNumImages
+        lImageNum = lNumImages
         dbTotalCapTime = lTimeEnd - lTimeStart
         lTimeAfterImage = lTimeEnd - lTimeBeforeImage
-        dbImageTime = dbTotalCapTime / sImageNum
+        dbImageTime = dbTotalCapTime / lImageNum
         ' For example, 100 frames in 2500 ms gives 40 fps and 25 ms per frame. Both operands are
         ' converted to Double, so a zero elapsed time gives Infinity instead of throwing.
-        dbFPS = ((sImageNum) / (lTimeEnd - lTimeStart) * 1000.0)
+        dbFPS = ((lImageNum) / (lTimeEnd - lTimeStart) * 1000.0)
 
 
         ' Times over one second are shown in seconds, so 2500 ms displays as 2.5 s.
@@ -366,16 +366,16 @@ Friend Class Form1
         conv.DemosaicMethod = dll.LucamDemosaicMethod.Quadratic '3x3 nearest neighbour interpolation of one plane and 5x5 bilinear interpolation of the other two
         conv.CorrectionMatrix = dll.LucamCorrectionMatrix.sRGB   '// sRGB Computer Monitors - default
 
-        sImageNum = 0
+        lImageNum = 0
 
-        While (sImageNum < sNumImages)
-            sImageNum = sImageNum + 1
+        While (lImageNum < lNumImages)
+            lImageNum = lImageNum + 1
             '// Setup file name
-            sFile = sDirPath + sImageTitle + sImageNum.ToString() + ".raw"
+            sFile = sDirPath + sImageTitle + lImageNum.ToString() + ".raw"
             ' This reads back the raw files written by the capture loop, using the same names and
-            ' numbering from 1 to sNumImages.
+            ' numbering from 1 to lNumImages.
             bBuf = File.ReadAllBytes(sFile)
-            sFile = sDirPath + sConvertedImageTitle + sImageNum.ToString() + ".bmp"
+            sFile = sDirPath + sConvertedImageTitle + lImageNum.ToString() + ".bmp"
 
             ' Mono8 frames are converted to 8-bit-per-channel Rgb24. All other pixel formats take
             ' the Rgb48 path, which uses two bytes per channel.

@@ -28,8 +28,6 @@ Friend Class Form1
     ''' controls to their disconnected state.
     ''' </summary>
     Private Sub Form1_Terminate()
-        If m_bRunning = True Then
-        End If
         If m_bConnected = True Then
             Try
                 api.CameraClose(m_hCamera)
@@ -225,8 +223,8 @@ Friend Class Form1
         binningFactor = 1
         ' Integer division truncates, so the width becomes the largest multiple of 8 times the
         ' binning factor that fits the maximum. For example, 1286 \ 8 = 160, giving 1280.
-        camFrameFormat.Format.Width = ((captureInfo.Width \ (binningFactor * 8)) * (binningFactor * 8))
-        camFrameFormat.Format.Height = ((captureInfo.Height \ (binningFactor * 8)) * (binningFactor * 8))
+        camFrameFormat.Format.Width = (captureInfo.Width \ (binningFactor * 8)) * (binningFactor * 8)
+        camFrameFormat.Format.Height = (captureInfo.Height \ (binningFactor * 8)) * (binningFactor * 8)
         camFrameFormat.Format.BinningX = CShort(binningFactor)
         camFrameFormat.Format.BinningY = CShort(binningFactor)
         camFrameFormat.Format.FlagsX = 0 ' use FrameFormatFlags.BinSum for BinSum or FrameFormatFlags.BinAvg for BinAvg, pixel binning
@@ -327,7 +325,7 @@ Friend Class Form1
         dbImageTime = dbTotalCapTime / lImageNum
         ' For example, 100 frames in 2500 ms gives 40 fps and 25 ms per frame. Both operands are
         ' converted to Double, so a zero elapsed time gives Infinity instead of throwing.
-        dbFPS = ((lImageNum) / (lTimeEnd - lTimeStart) * 1000.0)
+        dbFPS = lImageNum / (lTimeEnd - lTimeStart) * 1000.0
 
 
         ' Times over one second are shown in seconds, so 2500 ms displays as 2.5 s.
@@ -362,7 +360,7 @@ Friend Class Form1
         ' Three output bytes per raw byte, again with an upper bound rather than a length. Rgb48
         ' output from 16-bit input stays within this size because lSize was already doubled for
         ' Gray16.
-        ReDim bConvertedBuf((lSize * 3))
+        ReDim bConvertedBuf(lSize * 3)
         conv.DemosaicMethod = dll.LucamDemosaicMethod.Quadratic '3x3 nearest neighbour interpolation of one plane and 5x5 bilinear interpolation of the other two
         conv.CorrectionMatrix = dll.LucamCorrectionMatrix.sRGB   '// sRGB Computer Monitors - default
 
@@ -413,10 +411,10 @@ Friend Class Form1
 
         End If
 
-        For i = 0 To CInt(src.Length - 1)
-            buffer((i * 3)) = src(i)
-            buffer((i * 3) + 1) = src(i)
-            buffer((i * 3) + 2) = src(i)
+        For i = 0 To src.Length - 1
+            buffer(i * 3) = src(i)
+            buffer(i * 3 + 1) = src(i)
+            buffer(i * 3 + 2) = src(i)
         Next i
 
     End Sub

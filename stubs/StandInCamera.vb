@@ -7,6 +7,7 @@ Friend Class StandInCamera
     Friend ReadOnly MaxResolution As Size
     Friend ReadOnly FrameRate As Single
     Friend ReadOnly Properties As New Dictionary(Of LucamProperty, Single)
+    Friend ReadOnly IsColour As Boolean
     Friend FastFrames As LucamFrameFormat? '// set while in fast frames mode
     Friend FramesTaken As Integer
     Friend LastError As LucamError
@@ -26,17 +27,12 @@ Friend Class StandInCamera
         MaxResolution = max
         FrameRate = rate
         Properties(LucamProperty.ColorFormat) = colorFormat
+        IsColour = colorFormat <> 0
         Dim names() As LucamProperty = {LucamProperty.Exposure, LucamProperty.Gain, LucamProperty.BlueGain, LucamProperty.RedGain, LucamProperty.Green1Gain, LucamProperty.Green2Gain}
         For i As Integer = 0 To names.Length - 1
             Properties(names(i)) = values(i)
         Next
     End Sub
-
-    Friend ReadOnly Property IsColour As Boolean
-        Get
-            Return Properties(LucamProperty.ColorFormat) <> 0
-        End Get
-    End Property
 
     ''' <summary>Fills the buffer with the next frame of the fast frames format, low byte first.</summary>
     Friend Sub TakeFrame(ByVal buffer() As Byte)
